@@ -1,0 +1,40 @@
+Imports GTA, GTA.Math, GTA.Native
+
+Public Class Promo
+    Inherits Script
+    Private bool1 As Boolean
+
+    Public Sub New()
+        MyBase.New()
+        Me.bool1 = False
+    End Sub
+
+    Private Sub DisplayAd(sender As Object, e As GTA.GraphicsEventArgs) Handles MyBase.PerFrameDrawing
+        ' Drawn every frame until Delete sets bool1, which nothing resets.
+        If (Not bool1) Then
+            ' Positions below are screen fractions; 0.25 starts text a quarter across.
+            e.Graphics.Scaling = FontScaling.ScreenUnits
+            e.Graphics.DrawText("Don't forget to check out all of our other mods, software & apps!", 0.25F, 0.5F, MAIN.font_02)
+            e.Graphics.DrawText("Visit now, and we'll welcome you to our network @ www.modsite.example", 0.25F, CSng(0.56), MAIN.font_02)
+            e.Graphics.DrawText("Greetings from ModCrew - The Netherlands. Enjoy ;)", 0.25F, CSng(0.63), MAIN.font_02)
+            e.Graphics.DrawText("[Press DELETE to close this message]", 0.25F, CSng(0.68), MAIN.font_01)
+        End If
+    End Sub
+
+
+    Private Sub closead(sender As Object, e As GTA.KeyEventArgs) Handles MyBase.KeyDown
+        If e.Key = Keys.Delete Then
+            bool1 = True
+        End If
+    End Sub
+    ''' <summary>
+    ''' Runs alongside closead; both handle every KeyDown.
+    ''' </summary>
+    Private Sub WritePos(sender As Object, e As GTA.KeyEventArgs) Handles MyBase.KeyDown
+        If e.Key = Keys.NumPad0 Then
+            ' Appends "X,Y,Z  heading" once per press; True keeps earlier lines.
+            My.Computer.FileSystem.WriteAllText("C:\Users\Modder\Desktop\Nieuwe map (4)\pos.txt", Player.Character.Position.X.ToString + "," + Player.Character.Position.Y.ToString + "," + Player.Character.Position.Z.ToString + "  " + Player.Character.Heading.ToString & ControlChars.CrLf, True)
+        End If
+    End Sub
+
+End Class
