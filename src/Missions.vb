@@ -55,6 +55,23 @@ Public Class Missions
         'Bools
         Private bool1 As Boolean
 
+        Public Sub New()
+            blip_loc = New Vector3(120, 40, 0)
+            enemy_1_loc = New Vector3(135, 45, 0)
+            enemy_2_loc = New Vector3(138, 52, 0)
+            enemy_3_loc = New Vector3(142, 47, 0)
+            enemy_4_loc = New Vector3(145, 55, 0)
+            enemy_5_loc = New Vector3(140, 60, 0)
+            enemy_6_loc = New Vector3(148, 44, 0)
+            enemy_7_loc = New Vector3(150, 50, 0)
+            enemy_8_loc = New Vector3(136, 58, 0)
+            blip_ = Blip.AddBlip(blip_loc)
+            check_01 = New Checkpoint(blip_loc)
+            timer01 = New Timer(1000)
+            timer02 = New Timer(1)
+            timer01.Start()
+        End Sub
+
         ''' <summary>
         ''' The prompt is shown within 2 units of the checkpoint and only while no mission runs.
         ''' </summary>
@@ -67,7 +84,7 @@ Public Class Missions
         ''' <summary>
         ''' Enter starts the mission only within 2 units of the checkpoint and while none runs.
         ''' </summary>
-        Private Sub check_if_key_select(sender As Object, e As KeyEventArgs)
+        Private Sub check_if_key_select(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
             If e.Key = Keys.Enter AndAlso bool1 = False Then
                 If Player.Character.Position.DistanceTo(check_01.Position) < 2 Then
                     LoadMission()
@@ -218,7 +235,7 @@ Public Class Missions
             End If
         End Sub
 
-        Private Sub delete_mission_obj(ByVal sender As Object, ByVal e As KeyEventArgs)
+        Private Sub delete_mission_obj(ByVal sender As Object, ByVal e As KeyEventArgs) Handles MyBase.KeyDown
             If e.Key = Keys.Delete Then
                 If bool1 = True Then
 
@@ -281,6 +298,21 @@ Public Class Missions
         Private blip_ As Blip
         Private car_01_blip As Blip
 
+        Public Sub New()
+            blip_loc = New Vector3(-60, 90, 0)
+            car_01_loc = New Vector3(-55, 96, 0)
+            enemy_car_01_loc = New Vector3(-48, 100, 0)
+            enemy_car_02_loc = New Vector3(-62, 104, 0)
+            enemy_01_loc = New Vector3(-47, 98, 0)
+            enemy_02_loc = New Vector3(-60, 106, 0)
+            dest = New Vector3(-380, 420, 0)
+            blip_ = Blip.AddBlip(blip_loc)
+            check_01 = New Checkpoint(blip_loc)
+            timer01 = New Timer(1000)
+            timer02 = New Timer(1)
+            timer01.Start()
+        End Sub
+
         Private Sub check_if_reached_check(sender As Object, e As EventArgs) Handles timer01.Tick
             If bool1 = False Then
                 ' Missions 2 to 4 use a 1.5 unit radius; Mission_01 uses 2.
@@ -290,7 +322,7 @@ Public Class Missions
             End If
         End Sub
 
-        Private Sub check_if_key_press_select(sender As Object, e As KeyEventArgs)
+        Private Sub check_if_key_press_select(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
             If e.Key = Keys.Enter Then
                 If bool1 = False Then
                     If Player.Character.Position.DistanceTo(check_01.Position) < 1.5 Then
@@ -349,7 +381,7 @@ Public Class Missions
                 If Player.Character.isSittingInVehicle(car_01) Then
 
                     ' ToGround places each spawn on the ground below the stored point.
-                    enemy_car_01 = World.CreateVehicle("HUNTLEY", enemy_01_loc.ToGround)
+                    enemy_car_01 = World.CreateVehicle("HUNTLEY", enemy_car_01_loc.ToGround)
                     enemy_car_01.Heading = 292
                     enemy_car_01.Color = ColorIndex.Black
                     enemy_car_01.FeatureColor1 = ColorIndex.Black
@@ -490,6 +522,24 @@ Public Class Missions
         Private bool4 As Boolean
         Private bool5 As Boolean
 
+        Public Sub New()
+            blip_loc = New Vector3(-150, -80, 0)
+            car_01_loc = New Vector3(-145, -85, 0)
+            dest_01 = New Vector3(-520, -260, 0)
+            target_loc = New Vector3(-575, -310, 0)
+            guard_01_loc = New Vector3(-573, -313, 0)
+            guard_02_loc = New Vector3(-578, -308, 0)
+            heli_01_loc = New Vector3(-700, -200, 60)
+            heli_02_loc = New Vector3(-710, -220, 60)
+            blip_ = Blip.AddBlip(blip_loc)
+            check_01 = New Checkpoint(blip_loc)
+            timer01 = New Timer(1000)
+            timer02 = New Timer(1)
+            timer03 = New Timer(1)
+            timer04 = New Timer(1)
+            timer01.Start()
+        End Sub
+
         Private Sub check_if_player_reached_check(sender As Object, e As EventArgs) Handles timer01.Tick
             ' The prompt is hidden while a mission runs (bool1) and while the "not enough points"
             ' message shows (bool2).
@@ -501,7 +551,7 @@ Public Class Missions
             End If
         End Sub
 
-        Private Sub check_if_keypress_select(sender As Object, e As KeyEventArgs)
+        Private Sub check_if_keypress_select(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
             If e.Key = Keys.Enter Then
                 If bool1 = False Then
                     ' For a whole-number total, > 14 means at least 15, which is the amount
@@ -774,6 +824,33 @@ Public Class Missions
         'Timers
         Private WithEvents timer02 As Timer
 
+        Public Sub New()
+            blip_loc = New Vector3(60, -140, 0)
+            heli_loc = New Vector3(70, -150, 25)
+            loc_01 = New Vector3(200, -300, 60)
+            loc_02 = New Vector3(260, -380, 60)
+            loc_03 = New Vector3(180, -460, 60)
+            loc_04 = New Vector3(80, -420, 60)
+            loc_05 = New Vector3(40, -340, 60)
+            loc_06 = New Vector3(120, -280, 60)
+            car_01_loc = New Vector3(210, -310, 0)
+            car_02_loc = New Vector3(175, -455, 0)
+            car_03_loc = New Vector3(50, -345, 0)
+            ped_01_loc = New Vector3(205, -305, 0)
+            ped_02_loc = New Vector3(215, -315, 0)
+            ped_03_loc = New Vector3(255, -375, 0)
+            ped_04_loc = New Vector3(262, -390, 0)
+            ped_05_loc = New Vector3(180, -450, 0)
+            ped_06_loc = New Vector3(85, -415, 0)
+            ped_07_loc = New Vector3(45, -340, 0)
+            ped_08_loc = New Vector3(125, -285, 0)
+            blip_ = Blip.AddBlip(blip_loc)
+            check_01 = New Checkpoint(blip_loc)
+            timer01 = New Timer(1000)
+            timer02 = New Timer(1)
+            timer01.Start()
+        End Sub
+
         Private Sub check_if_player_reached_check(sender As Object, e As EventArgs) Handles timer01.Tick
             If bool1 = False Then
                 'Check distance
@@ -783,7 +860,7 @@ Public Class Missions
             End If
         End Sub
 
-        Private Sub check_if_keypress_select(sender As Object, e As KeyEventArgs)
+        Private Sub check_if_keypress_select(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
             ' The distance is checked before bool1, so Enter pressed away from the checkpoint does
             ' nothing.
             If e.Key = Keys.Enter AndAlso Player.Character.Position.DistanceTo(check_01.Position) < 1.5 Then
@@ -917,7 +994,7 @@ Public Class Missions
         ''' Delete removes all mission vehicles and peds and clears bool1, so the pass check stops
         ''' reading them.
         ''' </summary>
-        Private Sub delete_mission(ByVal sender As Object, ByVal e As KeyEventArgs)
+        Private Sub delete_mission(ByVal sender As Object, ByVal e As KeyEventArgs) Handles MyBase.KeyDown
             If e.Key = Keys.Delete Then
                 If bool1 = True Then
 
@@ -986,7 +1063,7 @@ Public Class Missions
         ''' <summary>
         ''' T only acts while Air Raid runs and the player sits in heli.
         ''' </summary>
-        Private Sub leave_heli_safely(ByVal sender As Object, ByVal e As KeyEventArgs)
+        Private Sub leave_heli_safely(ByVal sender As Object, ByVal e As KeyEventArgs) Handles MyBase.KeyDown
             If e.Key = Keys.T Then
                 If bool1 = True Then
                     If Player.Character.isSittingInVehicle(heli) Then
