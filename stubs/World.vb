@@ -93,7 +93,7 @@ Namespace GTA
 
         Public ReadOnly Property Exists As Boolean
             Get
-                Return World.Entities.Contains(Me)
+                Return World.Entities(Number - 1) Is Me
             End Get
         End Property
 
