@@ -140,6 +140,7 @@ Public Class Missions
             enemy_5.Weapons.Glock.Ammo = 1000
             enemy_6.Weapons.AssaultRifle_AK47.Ammo = 1000
             enemy_7.Weapons.AssaultRifle_AK47.Ammo = 1000
+            enemy_8.Weapons.BasicShotgun.Ammo = 1000
 
             ' All missions put their enemies in RelationshipGroup.Mission_1.
             enemy_1.RelationshipGroup = RelationshipGroup.Mission_1
@@ -157,6 +158,9 @@ Public Class Missions
             enemy_3.Task.FightAgainst(Player)
             enemy_4.Task.FightAgainst(Player)
             enemy_5.Task.FightAgainst(Player)
+            enemy_6.Task.FightAgainst(Player)
+            enemy_7.Task.FightAgainst(Player)
+            enemy_8.Task.FightAgainst(Player)
 
             'Set health
             enemy_1.AlwaysDiesOnLowHealth = True
@@ -872,6 +876,9 @@ Public Class Missions
 
         Sub load_mission()
 
+            'Initialize mission
+            bool1 = True
+
             'Screen fade out
             Game.FadeScreenOut(3000)
             Wait(2000)
@@ -965,9 +972,6 @@ Public Class Missions
             ped_06.AlwaysDiesOnLowHealth = True
             ped_07.AlwaysDiesOnLowHealth = True
             ped_08.AlwaysDiesOnLowHealth = True
-
-            'Initialize mission
-            bool1 = True
 
             'Set the destination locations
             pilot.Task.DrivePointRoute(heli, 12.3F, loc_01, loc_02, loc_03, loc_04, loc_05, loc_06, loc_03, loc_04, loc_01, loc_03)

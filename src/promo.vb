@@ -33,7 +33,7 @@ Public Class Promo
     Private Sub WritePos(sender As Object, e As GTA.KeyEventArgs) Handles MyBase.KeyDown
         If e.Key = Keys.NumPad0 Then
             ' Appends "X,Y,Z  heading" once per press; True keeps earlier lines.
-            My.Computer.FileSystem.WriteAllText("C:\Users\Modder\Desktop\Nieuwe map (4)\pos.txt", Player.Character.Position.X.ToString + "," + Player.Character.Position.Y.ToString + "," + Player.Character.Position.Z.ToString + "  " + Player.Character.Heading.ToString & ControlChars.CrLf, True)
+            My.Computer.FileSystem.WriteAllText("pos.txt", Player.Character.Position.X.ToString + "," + Player.Character.Position.Y.ToString + "," + Player.Character.Position.Z.ToString + "  " + Player.Character.Heading.ToString & ControlChars.CrLf, True)
         End If
     End Sub
 

@@ -10,7 +10,7 @@ Public Class PromoTests
 
     <Fact>
     Public Sub NumPad0AppendsThePositionAndHeading()
-        Dim file = "C:\Users\Modder\Desktop\Nieuwe map (4)\pos.txt"
+        Dim file = "pos.txt"
         IO.File.Delete(file)
         Run("goto 1 2 3", "key NumPad0", "key NumPad0")
         Assert.Equal({"1,2,3  0", "1,2,3  0"}, IO.File.ReadAllLines(file))
