@@ -53,7 +53,7 @@ Public Class Missions
         Private check_01 As Checkpoint
 
         'Bools
-        Private bool1 As Boolean
+        Private mission_running As Boolean
 
         Public Sub New()
             blip_loc = New Vector3(120, 40, 0)
@@ -76,7 +76,7 @@ Public Class Missions
         ''' The prompt is shown within 2 units of the checkpoint and only while no mission runs.
         ''' </summary>
         Private Sub check_if_reached_checkpoint(sender As Object, e As EventArgs) Handles timer01.Tick
-            If Player.Character.Position.DistanceTo(check_01.Position) < 2 AndAlso bool1 = False Then
+            If Player.Character.Position.DistanceTo(check_01.Position) < 2 AndAlso mission_running = False Then
                 GTA.Native.Function.Call("PRINT_STRING_WITH_LITERAL_STRING_NOW", "STRING", "Press [ENTER] to start a gang war.", 1000, 1)
             End If
         End Sub
@@ -85,7 +85,7 @@ Public Class Missions
         ''' Enter starts the mission only within 2 units of the checkpoint and while none runs.
         ''' </summary>
         Private Sub check_if_key_select(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
-            If e.Key = Keys.Enter AndAlso bool1 = False Then
+            If e.Key = Keys.Enter AndAlso mission_running = False Then
                 If Player.Character.Position.DistanceTo(check_01.Position) < 2 Then
                     LoadMission()
                 End If
@@ -96,7 +96,7 @@ Public Class Missions
         ''' This runs on every timer01 tick, so the wanted level stays at 0 for the whole mission.
         ''' </summary>
         Private Sub no_cops(sender As Object, e As EventArgs) Handles timer01.Tick
-            If bool1 = True Then
+            If mission_running = True Then
                 Player.WantedLevel = 0
             End If
         End Sub
@@ -105,9 +105,9 @@ Public Class Missions
 
             'Load details
             delete_temp_obj()
-            ' bool1 gates the pass check on timer02, hides the start prompt and blocks a second
+            ' mission_running gates the pass check on timer02, hides the start prompt and blocks a second
             ' Enter while the mission runs.
-            bool1 = True
+            mission_running = True
             ' An interval of 1 runs the timer02 checks as often as the script allows.
             timer02.Interval = 1
             timer02.Start()
@@ -200,7 +200,7 @@ Public Class Missions
         ''' Each tick hides the blips of dead enemies, then checks whether all of them are dead.
         ''' </summary>
         Private Sub check_if_mission_passed(sender As Object, e As EventArgs) Handles timer02.Tick
-            If bool1 = True Then
+            If mission_running = True Then
 
                 If enemy_1.isDead = True Then
                     enemy_1_blip.Display = BlipDisplay.Hidden
@@ -229,9 +229,9 @@ Public Class Missions
 
                 ' The mission passes only when all eight enemies are dead.
                 If enemy_1.isDead = True AndAlso enemy_2.isDead = True AndAlso enemy_3.isDead = True AndAlso enemy_4.isDead = True AndAlso enemy_5.isDead = True AndAlso enemy_6.isDead = True AndAlso enemy_7.isDead = True AndAlso enemy_8.isDead = True Then
-                    ' bool1 is cleared in the same tick as the award, so the outer check fails
+                    ' mission_running is cleared in the same tick as the award, so the outer check fails
                     ' from the next tick on and the 20 points are added once.
-                    bool1 = False
+                    mission_running = False
                     GTA.Native.Function.Call("PRINT_STRING_WITH_LITERAL_STRING_NOW", "STRING", "Mission passed! You just earned 20 V-Points!", 2500, 1)
                     MAIN.vpoints = MAIN.vpoints + 20
                 End If
@@ -241,7 +241,7 @@ Public Class Missions
 
         Private Sub delete_mission_obj(ByVal sender As Object, ByVal e As KeyEventArgs) Handles MyBase.KeyDown
             If e.Key = Keys.Delete Then
-                If bool1 = True Then
+                If mission_running = True Then
 
                     enemy_1.Delete()
                     enemy_2.Delete()
@@ -251,9 +251,9 @@ Public Class Missions
                     enemy_6.Delete()
                     enemy_7.Delete()
                     enemy_8.Delete()
-                    ' Clearing bool1 stops check_if_mission_passed from reading the deleted peds
+                    ' Clearing mission_running stops check_if_mission_passed from reading the deleted peds
                     ' and lets Enter start the mission again.
-                    bool1 = False
+                    mission_running = False
 
                 End If
             End If
@@ -292,8 +292,8 @@ Public Class Missions
         Private WithEvents timer02 As Timer
 
         'Bools
-        Private bool1 As Boolean
-        Private bool2 As Boolean
+        Private mission_running As Boolean
+        Private enemies_spawned As Boolean
 
         'Checkpoints
         Private check_01 As Checkpoint
@@ -318,7 +318,7 @@ Public Class Missions
         End Sub
 
         Private Sub check_if_reached_check(sender As Object, e As EventArgs) Handles timer01.Tick
-            If bool1 = False Then
+            If mission_running = False Then
                 ' Missions 2 to 4 use a 1.5 unit radius; Mission_01 uses 2.
                 If Player.Character.Position.DistanceTo(check_01.Position) < 1.5 Then
                     GTA.Native.Function.Call("PRINT_STRING_WITH_LITERAL_STRING_NOW", "STRING", "Press [ENTER] to start Car Burgler.", 1000, 1)
@@ -328,7 +328,7 @@ Public Class Missions
 
         Private Sub check_if_key_press_select(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
             If e.Key = Keys.Enter Then
-                If bool1 = False Then
+                If mission_running = False Then
                     If Player.Character.Position.DistanceTo(check_01.Position) < 1.5 Then
                         load_mission()
                     End If
@@ -338,9 +338,9 @@ Public Class Missions
 
         Sub load_mission()
 
-            ' bool1 is set before the fade and the waits, so an Enter pressed in that time cannot
+            ' mission_running is set before the fade and the waits, so an Enter pressed in that time cannot
             ' start the mission again.
-            bool1 = True
+            mission_running = True
 
             Game.FadeScreenOut(2000)
 
@@ -380,8 +380,8 @@ Public Class Missions
         End Sub
 
         Private Sub check_if_player_in_car(sender As Object, e As EventArgs) Handles timer02.Tick
-            ' bool2 makes this spawn step run once. It is set only at the end of the block.
-            If bool1 = True AndAlso bool2 = False Then
+            ' enemies_spawned makes this spawn step run once. It is set only at the end of the block.
+            If mission_running = True AndAlso enemies_spawned = False Then
                 If Player.Character.isSittingInVehicle(car_01) Then
 
                     ' ToGround places each spawn on the ground below the stored point.
@@ -426,14 +426,14 @@ Public Class Missions
 
                     GTA.Native.Function.Call("PRINT_STRING_WITH_LITERAL_STRING_NOW", "STRING", "Take the car to its ~y~destination~w~.", 2500, 1)
 
-                    bool2 = True
+                    enemies_spawned = True
 
                 End If
             End If
         End Sub
 
         Private Sub check_if_reached_dest(sender As Object, e As EventArgs) Handles timer02.Tick
-            If bool1 = True Then
+            If mission_running = True Then
                 ' The mission passes only with the player inside car_01 and within 3.5 units of
                 ' dest.
                 If Player.Character.Position.DistanceTo(dest) < 3.5 AndAlso Player.Character.isSittingInVehicle(car_01) Then
@@ -464,7 +464,7 @@ Public Class Missions
                     ' again.
                     timer01.Stop()
                     timer02.Stop()
-                    bool1 = False
+                    mission_running = False
                 End If
             End If
         End Sub
@@ -520,11 +520,11 @@ Public Class Missions
         Private check_01 As Checkpoint
 
         'Bools
-        Private bool1 As Boolean
-        Private bool2 As Boolean
-        Private bool3 As Boolean
-        Private bool4 As Boolean
-        Private bool5 As Boolean
+        Private mission_running As Boolean
+        Private points_message_shown As Boolean
+        Private car_entered As Boolean
+        Private destination_reached As Boolean
+        Private helis_spawned As Boolean
 
         Public Sub New()
             blip_loc = New Vector3(-150, -80, 0)
@@ -545,9 +545,8 @@ Public Class Missions
         End Sub
 
         Private Sub check_if_player_reached_check(sender As Object, e As EventArgs) Handles timer01.Tick
-            ' The prompt is hidden while a mission runs (bool1) and while the "not enough points"
-            ' message shows (bool2).
-            If bool1 = False AndAlso bool2 = False Then
+            ' The prompt is hidden while a mission runs and while the "not enough points" message shows.
+            If mission_running = False AndAlso points_message_shown = False Then
                 'Check distance
                 If Player.Character.Position.DistanceTo(check_01.Position) < 1.5 Then
                     GTA.Native.Function.Call("PRINT_STRING_WITH_LITERAL_STRING_NOW", "STRING", "Press [ENTER] to play Hitman.", 1000, 1)
@@ -557,20 +556,20 @@ Public Class Missions
 
         Private Sub check_if_keypress_select(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
             If e.Key = Keys.Enter Then
-                If bool1 = False Then
+                If mission_running = False Then
                     ' For a whole-number total, > 14 means at least 15, which is the amount
                     ' load_mission takes off. For example, 15 points leaves 0 after the charge.
                     If Player.Character.Position.DistanceTo(check_01.Position) < 1.5 AndAlso MAIN.vpoints > 14 Then
                         'Key pressed and is near the mission start point
                         load_mission()
                     ElseIf MAIN.vpoints <= 14 AndAlso Player.Character.Position.DistanceTo(check_01.Position) < 1.5 Then
-                        ' bool2 hides the start prompt while this message shows, so the two texts
+                        ' points_message_shown hides the start prompt while this message shows, so the two texts
                         ' don't overwrite each other. It is cleared after the same 2500 ms the
                         ' message lasts.
-                        bool2 = True
+                        points_message_shown = True
                         GTA.Native.Function.Call("PRINT_STRING_WITH_LITERAL_STRING_NOW", "STRING", "You need at least 15 V-Points to play this!", 2500, 1)
                         Wait(2500)
-                        bool2 = False
+                        points_message_shown = False
                     End If
                 End If
             End If
@@ -607,7 +606,7 @@ Public Class Missions
             'Set temp objects
             check_01.Visible = False
             blip_.Display = BlipDisplay.Hidden
-            bool1 = True
+            mission_running = True
 
             Game.FadeScreenIn(3000)
 
@@ -619,7 +618,7 @@ Public Class Missions
         Sub load_mission()
             'Initialize mission
 
-            bool1 = True
+            mission_running = True
 
             'Loss in Vpoints
             MAIN.vpoints = MAIN.vpoints - 15
@@ -629,8 +628,8 @@ Public Class Missions
         End Sub
 
         Private Sub check_if_player_in_car(sender As Object, e As EventArgs) Handles timer02.Tick
-            ' bool3 makes this step run once, so timer03 is started only one time.
-            If bool1 = True AndAlso bool3 = False Then
+            ' car_entered makes this step run once, so timer03 is started only one time.
+            If mission_running = True AndAlso car_entered = False Then
                 'Check if the player is sitting in the car
                 If Player.Character.isSittingInVehicle(car_01) Then
                     car_01_blip.Delete()
@@ -643,7 +642,7 @@ Public Class Missions
                     timer03.Interval = 1
                     timer03.Start()
 
-                    bool3 = True
+                    car_entered = True
 
                 End If
             End If
@@ -654,9 +653,9 @@ Public Class Missions
         ''' up.
         ''' </summary>
         Private Sub check_if_player_reached_destination(sender As Object, e As EventArgs) Handles timer03.Tick
-            ' bool4 makes the arrival step run once, so the guards are set up and timer04 is
+            ' destination_reached makes the arrival step run once, so the guards are set up and timer04 is
             ' started only one time.
-            If bool1 = True AndAlso bool4 = False Then
+            If mission_running = True AndAlso destination_reached = False Then
                 If Player.Character.isSittingInVehicle(car_01) AndAlso Player.Character.Position.DistanceTo(dest_01) < 3 Then
                     'Reached destination
 
@@ -685,15 +684,15 @@ Public Class Missions
                     timer04.Interval = 1
                     timer04.Start()
 
-                    bool4 = True
+                    destination_reached = True
 
                 End If
             End If
         End Sub
 
         Private Sub check_if_target_died(sender As Object, e As EventArgs) Handles timer04.Tick
-            ' bool5 makes the helicopter attack spawn only once after the target dies.
-            If bool1 = True AndAlso bool5 = False Then
+            ' helis_spawned makes the helicopter attack spawn only once after the target dies.
+            If mission_running = True AndAlso helis_spawned = False Then
                 If target.isDead = True Then
                     target_blip.Delete()
 
@@ -745,7 +744,7 @@ Public Class Missions
                     pass_01.WillDoDrivebys = True
                     pass_02.WillDoDrivebys = True
 
-                    bool5 = True
+                    helis_spawned = True
 
                 End If
             End If
@@ -771,7 +770,7 @@ Public Class Missions
 
         'Timers
         Private WithEvents timer01 As Timer
-        Private bool1 As Boolean
+        Private mission_running As Boolean
         Private bool2 As Boolean
         Private bool3 As Boolean
 
@@ -856,7 +855,7 @@ Public Class Missions
         End Sub
 
         Private Sub check_if_player_reached_check(sender As Object, e As EventArgs) Handles timer01.Tick
-            If bool1 = False Then
+            If mission_running = False Then
                 'Check distance
                 If Player.Character.Position.DistanceTo(check_01.Position) < 1.5 Then
                     GTA.Native.Function.Call("PRINT_STRING_WITH_LITERAL_STRING_NOW", "STRING", "Press [ENTER] to play Air Raid.", 1000, 1)
@@ -865,10 +864,10 @@ Public Class Missions
         End Sub
 
         Private Sub check_if_keypress_select(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
-            ' The distance is checked before bool1, so Enter pressed away from the checkpoint does
+            ' The distance is checked before mission_running, so Enter pressed away from the checkpoint does
             ' nothing.
             If e.Key = Keys.Enter AndAlso Player.Character.Position.DistanceTo(check_01.Position) < 1.5 Then
-                If bool1 = False Then
+                If mission_running = False Then
                     load_mission()
                 End If
             End If
@@ -877,7 +876,7 @@ Public Class Missions
         Sub load_mission()
 
             'Initialize mission
-            bool1 = True
+            mission_running = True
 
             'Screen fade out
             Game.FadeScreenOut(3000)
@@ -995,12 +994,12 @@ Public Class Missions
         End Sub
 
         ''' <summary>
-        ''' Delete removes all mission vehicles and peds and clears bool1, so the pass check stops
+        ''' Delete removes all mission vehicles and peds and clears mission_running, so the pass check stops
         ''' reading them.
         ''' </summary>
         Private Sub delete_mission(ByVal sender As Object, ByVal e As KeyEventArgs) Handles MyBase.KeyDown
             If e.Key = Keys.Delete Then
-                If bool1 = True Then
+                If mission_running = True Then
 
                     car_01.Delete()
                     car_02.Delete()
@@ -1019,13 +1018,13 @@ Public Class Missions
 
                     heli.Delete()
 
-                    bool1 = False
+                    mission_running = False
                 End If
             End If
         End Sub
 
         Private Sub check_if_mission_passed(sender As Object, e As EventArgs) Handles timer02.Tick
-            If bool1 = True Then
+            If mission_running = True Then
                 'Check if all the peds have dies
                 If ped_01.isDead = True AndAlso ped_01_blip.Exists Then
                     ped_01_blip.Delete()
@@ -1057,9 +1056,9 @@ Public Class Missions
                     'Mission passed
                     MAIN.vpoints = MAIN.vpoints + 100
                     GTA.Native.Function.Call("PRINT_STRING_WITH_LITERAL_STRING_NOW", "STRING", "Mission passed! You just earned 100 V-Points!!", 2500, 1)
-                    ' Clearing bool1 stops this handler on the next tick, so the 100 points are
+                    ' Clearing mission_running stops this handler on the next tick, so the 100 points are
                     ' added once.
-                    bool1 = False
+                    mission_running = False
                 End If
             End If
         End Sub
@@ -1069,7 +1068,7 @@ Public Class Missions
         ''' </summary>
         Private Sub leave_heli_safely(ByVal sender As Object, ByVal e As KeyEventArgs) Handles MyBase.KeyDown
             If e.Key = Keys.T Then
-                If bool1 = True Then
+                If mission_running = True Then
                     If Player.Character.isSittingInVehicle(heli) Then
 
                         'Slow down vehicle

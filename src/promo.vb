@@ -2,16 +2,16 @@ Imports GTA, GTA.Math, GTA.Native
 
 Public Class Promo
     Inherits Script
-    Private bool1 As Boolean
+    Private ad_closed As Boolean
 
     Public Sub New()
         MyBase.New()
-        Me.bool1 = False
+        Me.ad_closed = False
     End Sub
 
     Private Sub DisplayAd(sender As Object, e As GTA.GraphicsEventArgs) Handles MyBase.PerFrameDrawing
-        ' Drawn every frame until Delete sets bool1, which nothing resets.
-        If (Not bool1) Then
+        ' Drawn every frame until Delete sets ad_closed, which nothing resets.
+        If (Not ad_closed) Then
             ' Positions below are screen fractions; 0.25 starts text a quarter across.
             e.Graphics.Scaling = FontScaling.ScreenUnits
             e.Graphics.DrawText("Don't forget to check out all of our other mods, software & apps!", 0.25F, 0.5F, MAIN.font_02)
@@ -24,7 +24,7 @@ Public Class Promo
 
     Private Sub closead(sender As Object, e As GTA.KeyEventArgs) Handles MyBase.KeyDown
         If e.Key = Keys.Delete Then
-            bool1 = True
+            ad_closed = True
         End If
     End Sub
     ''' <summary>
