@@ -152,7 +152,7 @@ Public Class Missions
             enemy_7.RelationshipGroup = RelationshipGroup.Mission_1
             enemy_8.RelationshipGroup = RelationshipGroup.Mission_1
 
-            'Engae player and attack 
+            'Engage player and attack
             enemy_1.Task.FightAgainst(Player)
             enemy_2.Task.FightAgainst(Player)
             enemy_3.Task.FightAgainst(Player)
@@ -190,7 +190,6 @@ Public Class Missions
         ''' </summary>
         Sub delete_temp_obj()
 
-            'Function
             blip_.Display = BlipDisplay.Hidden
             check_01.Visible = False
 
@@ -588,7 +587,7 @@ Public Class Missions
             car_01_blip = Blip.AddBlip(car_01)
             car_01_blip.Color = BlipColor.Cyan
 
-            ' The sniper rifle is needed for the kill step at 550.
+            ' The sniper rifle is needed to kill the target.
             Player.Character.Weapons.BasicSniperRifle.Ammo = 1000
 
             'Create peds
@@ -597,7 +596,6 @@ Public Class Missions
             guard_01 = World.CreatePed("M_M_GRU2_HI_02", guard_01_loc)
             guard_02 = World.CreatePed("M_M_GRU2_HI_01", guard_02_loc)
 
-            'Start main while loop
             timer02.Interval = 1
             ' The stages run in a chain. timer02 waits for the car, then starts timer03 for the
             ' drive, which then starts timer04 for the kill.
@@ -888,7 +886,7 @@ Public Class Missions
             heli = World.CreateVehicle("MAVERICK", heli_loc)
             heli.EngineRunning = True
             heli.Heading = 200
-            ' The heli is frozen while peds and the player are placed, and is released at 819, one
+            ' The heli is frozen while peds and the player are placed, and is released one
             ' second after the fade-in starts.
             heli.FreezePosition = True
 
@@ -1025,7 +1023,7 @@ Public Class Missions
 
         Private Sub check_if_mission_passed(sender As Object, e As EventArgs) Handles timer02.Tick
             If mission_running = True Then
-                'Check if all the peds have dies
+                'Check if all the peds have died
                 If ped_01.isDead = True AndAlso ped_01_blip.Exists Then
                     ped_01_blip.Delete()
                 End If
@@ -1082,14 +1080,14 @@ Public Class Missions
                         ' from the same point.
                         Dim coords As Vector3 = New Vector3(Player.Character.Position.X, Player.Character.Position.Y, Player.Character.Position.Z)
 
-                        'Move the player down without Z the Z coordinate
+                        'Move the player down on the Z coordinate
                         Player.Character.Position = New Vector3(coords.X, coords.Y, coords.Z - 2)
                         Wait(20)
 
                         Player.Character.Position = New Vector3(coords.X, coords.Y, coords.Z - 2)
                         Wait(20)
 
-                        ' Each write sets the same point, 2 below the height taken at 907, not 2
+                        ' Each write sets the same point, 2 below the height taken above, not 2
                         ' lower each time. For example, a captured Z of 50 puts the player at 48
                         ' on all five writes.
                         Player.Character.Position = New Vector3(coords.X, coords.Y, coords.Z - 2)
