@@ -15,9 +15,9 @@ Public Class Promo
             ' Positions below are screen fractions; 0.25 starts text a quarter across.
             e.Graphics.Scaling = FontScaling.ScreenUnits
             e.Graphics.DrawText("Don't forget to check out all of our other mods, software & apps!", 0.25F, 0.5F, MAIN.font_02)
-            e.Graphics.DrawText("Visit now, and we'll welcome you to our network @ www.modsite.example", 0.25F, CSng(0.56), MAIN.font_02)
-            e.Graphics.DrawText("Greetings from ModCrew - The Netherlands. Enjoy ;)", 0.25F, CSng(0.63), MAIN.font_02)
-            e.Graphics.DrawText("[Press DELETE to close this message]", 0.25F, CSng(0.68), MAIN.font_01)
+            e.Graphics.DrawText("Visit now, and we'll welcome you to our network @ www.modsite.example", 0.25F, 0.56F, MAIN.font_02)
+            e.Graphics.DrawText("Greetings from ModCrew - The Netherlands. Enjoy ;)", 0.25F, 0.63F, MAIN.font_02)
+            e.Graphics.DrawText("[Press DELETE to close this message]", 0.25F, 0.68F, MAIN.font_01)
         End If
     End Sub
 
